@@ -32,10 +32,10 @@ Partial Module mdlPCONFIG
     <STAThread()> _
     Sub Main()
         sAssDir = Application.ExecutablePath
-        sAssDir = Left(sAssDir, sAssDir.LastIndexOf("\"))
+        sAssDir = Left(sAssDir, sAssDir.LastIndexOf(IO.Path.DirectorySeparatorChar))
         ' The path is quoted because it is written to the Run key and compared verbatim with that
         ' value in RunSystrayAtStartup.
-        sGuiPath = """" & sAssDir & "\" & PCONFIGGUIexe & """"
+        sGuiPath = """" & sAssDir & IO.Path.DirectorySeparatorChar & PCONFIGGUIexe & """"
         bWriteProxyConfig = False
         Threading.Thread.CurrentThread.Name = "Proxy Auto Config"
         Initializenotifyicon()
@@ -127,7 +127,7 @@ Partial Module mdlPCONFIG
 
                     For Each nliNetwork As NetworkListItem In nliNetworks
                         With nliNetwork
-                            If (.BaseAddress(True) And .NetworkMask(True)) = (iCurrentNetwork And .NetworkMask(True)) Then
+                            If (.NetworkAddress(True) And .NetworkMask(True)) = (iCurrentNetwork And .NetworkMask(True)) Then
                                 sProxyServer = .ProxyServer
                                 sProxyOverride = .ProxyOverride
                                 bProxyEnable = .ProxyEnabled
@@ -317,7 +317,7 @@ Partial Module mdlPCONFIG
         Dim sSubnetList As String
         For Each nliNetwork In nliNetworks
             With nliNetwork
-                sSubnet = .BaseAddress(False)
+                sSubnet = .NetworkAddress(False)
                 If sSubnetList <> "" Then sSubnetList &= ","
                 sSubnetList &= sSubnet
 
@@ -632,7 +632,7 @@ Partial Module mdlPCONFIG
         ListToArr = Array.CreateInstance(GetType(String), colTemp.Count)
         i = 0
         For Each sItem In colTemp
-            ListToArr(i) = sItem
+            ListToArr.SetValue(sItem, i)
             i += 1
         Next
 
