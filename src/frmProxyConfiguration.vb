@@ -172,6 +172,25 @@ Public Class frmProxyConfiguration
         End If
     End Sub
 
+    Private Sub cmdAddSubnet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAddSubnet.Click
+        ' The add dialog fills the New* properties; the subnet goes last in the match order.
+        Dim frmAdd As New frmAddSubnet
+        If frmAdd.ShowDialog(Me) = DialogResult.OK Then
+            iMaxLoadOrder += 1
+            Dim nliNetwork As New NetworkListItem
+            With nliNetwork
+                .NetworkAddress = NewSubnet
+                .NetworkMask = NewSubnetMask
+                .ProxyEnabled = NewProxyEnabled
+                .ProxyServer = NewProxyServer
+                .ProxyOverride = NewProxyOverride
+                .LoadOrder = iMaxLoadOrder
+            End With
+            lbProxyEnabledSubnets.SelectedIndex = lbProxyEnabledSubnets.Items.Add(nliNetwork)
+        End If
+        frmAdd.Dispose()
+    End Sub
+
     Private Sub cmdRemoveSubnet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRemoveSubnet.Click
         ' Requires a selection; the button is enabled only when SelectedIndex >= 0. Removing the
         ' selected item clears the selection, so the refresh below disables the editing controls.

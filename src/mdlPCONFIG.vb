@@ -387,8 +387,9 @@ Partial Module mdlPCONFIG
 
     Sub ExitSelect(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            If frmSettings IsNot Nothing Then frmSettings.Close()
-            If frmAbout IsNot Nothing Then frmAbout.Close()
+            ' Each dialog is closed on its own thread, and before Application.Exit, else Mono hangs.
+            If frmSettings IsNot Nothing Then frmSettings.Invoke(New MethodInvoker(AddressOf frmSettings.Close))
+            If frmAbout IsNot Nothing Then frmAbout.Invoke(New MethodInvoker(AddressOf frmAbout.Close))
         Catch
         End Try
         Application.Exit()
