@@ -387,9 +387,10 @@ Partial Module mdlPCONFIG
 
     Sub ExitSelect(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            ' Each dialog is closed on its own thread, and before Application.Exit, else Mono hangs.
-            If frmSettings IsNot Nothing Then frmSettings.Invoke(New MethodInvoker(AddressOf frmSettings.Close))
-            If frmAbout IsNot Nothing Then frmAbout.Invoke(New MethodInvoker(AddressOf frmAbout.Close))
+            ' Each dialog ends on its own thread before Application.Exit, else Mono hangs; DialogResult
+            ' ends one that another dialog has disabled, where Mono ignores Close.
+            If frmSettings IsNot Nothing Then frmSettings.Invoke(Sub() frmSettings.DialogResult = DialogResult.Cancel)
+            If frmAbout IsNot Nothing Then frmAbout.Invoke(Sub() frmAbout.DialogResult = DialogResult.Cancel)
         Catch
         End Try
         Application.Exit()
