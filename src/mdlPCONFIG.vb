@@ -502,7 +502,7 @@ Partial Module mdlPCONFIG
                 If iLoc > 0 Then iExt += 1
             Loop Until iExt > 4 Or sStrTemp = ""
             IPTemp = CLng("&H" & sIPHex)
-            If IPTemp > Math.Pow(2, 31) Then IPTemp -= (Math.Pow(2, 31) + Math.Pow(2, 31))
+            If IPTemp >= Math.Pow(2, 31) Then IPTemp -= (Math.Pow(2, 31) + Math.Pow(2, 31))
             If iExt = 3 Then
                 IPLong = CInt(IPTemp)
             Else
