@@ -387,10 +387,11 @@ Partial Module mdlPCONFIG
 
     Sub ExitSelect(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            ' Each dialog ends on its own thread before Application.Exit, else Mono hangs; DialogResult
-            ' ends one that another dialog has disabled, where Mono ignores Close.
-            If frmSettings IsNot Nothing Then frmSettings.Invoke(Sub() frmSettings.DialogResult = DialogResult.Cancel)
-            If frmAbout IsNot Nothing Then frmAbout.Invoke(Sub() frmAbout.DialogResult = DialogResult.Cancel)
+            ' Each open dialog, Add... included, ends on its own thread before Application.Exit, else
+            ' Mono hangs; DialogResult ends one that another dialog has disabled, where Mono ignores Close.
+            For Each frmOpen As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                frmOpen.Invoke(Sub() frmOpen.DialogResult = DialogResult.Cancel)
+            Next
         Catch
         End Try
         Application.Exit()
