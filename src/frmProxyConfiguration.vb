@@ -154,6 +154,9 @@ Public Class frmProxyConfiguration
         Else
             cmdMoveUp.Image = imgMoveUpDis
             cmdMoveDown.Image = imgMoveDownDis
+            cmdMoveUp.Enabled = False
+            cmdMoveDown.Enabled = False
+            cmdRemoveSubnet.Enabled = False
             lbProxyEnabledSubnets.Enabled = False
             ' Default mode edits nliDefNetwork directly; the subnet list is locked.
             Dim pNetworkListItem As NetworkListItem = nliDefNetwork
@@ -376,14 +379,16 @@ Public Class frmProxyConfiguration
             End If
         End If
         ' A FileName the dialog rejects raises an exception, so the dialog is reopened with no
-        ' preset name.
+        ' preset name. Cancel leaves the script as it was.
+        Dim drResult As DialogResult
         Try
             ofdScript.FileName = sScript
-            ofdScript.ShowDialog()
+            drResult = ofdScript.ShowDialog()
         Catch
             ofdScript.FileName = ""
-            ofdScript.ShowDialog()
+            drResult = ofdScript.ShowDialog()
         End Try
+        If drResult <> DialogResult.OK Then Exit Sub
         ' .vbs files are prefixed with wscript so they run through the script host. The match is
         ' case-sensitive, so X.VBS is only quoted.
         If ofdScript.FileName.EndsWith(".vbs") Then

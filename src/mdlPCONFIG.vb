@@ -105,182 +105,186 @@ Partial Module mdlPCONFIG
         Dim sScript As String = ""
         Static iLastNetwork As Integer = 0
 
-        ' The timer is stopped for the whole tick and restarted at the end, so a slow tick (name
-        ' lookup, registry, balloons) cannot overlap the next Elapsed event.
+        ' The timer is stopped for the whole tick and restarted at the end, also after an
+        ' exception, so a slow tick (name lookup, registry, balloons) cannot overlap the next
+        ' Elapsed event and a failed one does not end proxy management.
         tmrProxyManagement.Stop()
-        sIP = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName.ToString).AddressList(0).ToString
-        Dim iCurrentNetwork As Integer = IPLong(sIP)
+        Try
+            sIP = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName.ToString).AddressList(0).ToString
+            Dim iCurrentNetwork As Integer = IPLong(sIP)
 
-        bChanged = False
-        Select Case bEnabled
-            Case False
-                iNewState = 0
-            Case True
-                If sIP = "127.0.0.1" Then
-                    iNewState = 5
-                Else
-                    'Standaard configuratie ophalen
-                    bProxyEnable = nliDefNetwork.ProxyEnabled
-                    sProxyServer = nliDefNetwork.ProxyServer
-                    sProxyOverride = nliDefNetwork.ProxyOverride
-                    sScript = nliDefNetwork.Script
-
-                    For Each nliNetwork As NetworkListItem In nliNetworks
-                        With nliNetwork
-                            If (.NetworkAddress(True) And .NetworkMask(True)) = (iCurrentNetwork And .NetworkMask(True)) Then
-                                sProxyServer = .ProxyServer
-                                sProxyOverride = .ProxyOverride
-                                bProxyEnable = .ProxyEnabled
-                                sScript = .Script
-                                Exit For
-                            End If
-                        End With
-                    Next
-
-                    'IE_is_running checken
-                    Dim iIERunning As Integer = IERunning()
-                    If iIERunning > 0 Then
-                        bStatus = True
+            bChanged = False
+            Select Case bEnabled
+                Case False
+                    iNewState = 0
+                Case True
+                    If sIP = "127.0.0.1" Then
+                        iNewState = 5
                     Else
-                        bStatus = False
-                    End If
+                        'Standaard configuratie ophalen
+                        bProxyEnable = nliDefNetwork.ProxyEnabled
+                        sProxyServer = nliDefNetwork.ProxyServer
+                        sProxyOverride = nliDefNetwork.ProxyOverride
+                        sScript = nliDefNetwork.Script
 
-                    If bProxyEnable And sProxyServer <> "" Then
-                        ' While Internet Explorer runs, a switch is held in a pending state (3 or
-                        ' 4), and only when coming from the opposite or already-pending state.
-                        ' Pending states write nothing, so the switch happens on the first tick
-                        ' after IE closes.
-                        If bStatus And (iLastState = 2 Or iLastState = 3) Then
-                            iNewState = 3
+                        For Each nliNetwork As NetworkListItem In nliNetworks
+                            With nliNetwork
+                                If (.NetworkAddress(True) And .NetworkMask(True)) = (iCurrentNetwork And .NetworkMask(True)) Then
+                                    sProxyServer = .ProxyServer
+                                    sProxyOverride = .ProxyOverride
+                                    bProxyEnable = .ProxyEnabled
+                                    sScript = .Script
+                                    Exit For
+                                End If
+                            End With
+                        Next
+
+                        'IE_is_running checken
+                        Dim iIERunning As Integer = IERunning()
+                        If iIERunning > 0 Then
+                            bStatus = True
                         Else
-                            iNewState = 1
+                            bStatus = False
                         End If
-                    Else
-                        If bStatus And (iLastState = 1 Or iLastState = 4) Then
-                            iNewState = 4
-                        Else
-                            iNewState = 2
-                        End If
-                    End If
-                End If
 
-                ' The script runs once per address change, not on every tick. Because iLastNetwork
-                ' starts at 0, the first tick with an address always counts as a change.
-                If iLastNetwork <> iCurrentNetwork Then
-                    iLastNetwork = iCurrentNetwork
-                    If sScript <> "" Then
-                        RunScript(sScript)
-                    End If
-                    ' bChanged marks this tick as a network switch, so a registry mismatch below
-                    ' is treated as expected rather than as a manual edit.
-                    bChanged = True
-                End If
-        End Select
-
-        If sProxyServer IsNot Nothing Then
-            ' A server without a port gets the default port before it is compared and written, so
-            ' "proxy" becomes "proxy:80".
-            If sProxyServer.IndexOf(":") < 0 Then sProxyServer &= ":80"
-        End If
-
-        ReadProxyInfo(bDefaultState, sNewProxy, sNewOverride)
-        ' Manual edits are only checked when the state is steady and no write is already queued
-        ' for this tick.
-        If iNewState = iLastState And Not bWriteProxyConfig Then
-            'Als momenteel op automatisch staat, kijken of opslaan van profiel niet manueel gewijzigd is
-            Dim sWarning As String = ""
-            Select Case iLastState
-                Case 1
-                    'Ingesteld op gebruik van proxyserver
-                    If Not bDefaultState Then
-                        'Proxy is manualy deactivated
-                        sWarning = "Proxy was deactivated manualy."
-                    Else
-                        If (sNewProxy <> sProxyServer) Or (sNewOverride <> sProxyOverride) Then
-                            If bChanged Then
-                                NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, "Proxy changed -> " & sProxyServer, "Proxy Management", 15000)
+                        If bProxyEnable And sProxyServer <> "" Then
+                            ' While Internet Explorer runs, a switch is held in a pending state (3 or
+                            ' 4), and only when coming from the opposite or already-pending state.
+                            ' Pending states write nothing, so the switch happens on the first tick
+                            ' after IE closes.
+                            If bStatus And (iLastState = 2 Or iLastState = 3) Then
+                                iNewState = 3
                             Else
-                                sWarning = "Proxysettings were changed manualy."
+                                iNewState = 1
+                            End If
+                        Else
+                            If bStatus And (iLastState = 1 Or iLastState = 4) Then
+                                iNewState = 4
+                            Else
+                                iNewState = 2
                             End If
                         End If
                     End If
-                Case 2
-                    'Ingesteld op rechtstreekse internetverbinding zonder proxy (geen default proxy enable)
-                    If bDefaultState Then
-                        If Not bChanged Then
-                            'Proxy manueel geactiveerd
-                            sWarning = "Proxy was activated manualy."
+
+                    ' The script runs once per address change, not on every tick. Because iLastNetwork
+                    ' starts at 0, the first tick with an address always counts as a change.
+                    If iLastNetwork <> iCurrentNetwork Then
+                        iLastNetwork = iCurrentNetwork
+                        If sScript <> "" Then
+                            RunScript(sScript)
                         End If
+                        ' bChanged marks this tick as a network switch, so a registry mismatch below
+                        ' is treated as expected rather than as a manual edit.
+                        bChanged = True
                     End If
             End Select
-            If sWarning <> "" Then
-                ' With forced updates, the queued write below restores the configured settings in
-                ' this same tick. Without them, management is switched off and the state drops to
-                ' 0.
-                If bForceUpdates Then
-                    NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, sWarning, "Changed proxy settings restored!", 15000)
-                    NotifyIcon.Icon = mIcon(iLastState)
-                    NotifyIcon.Text = sProxyStatus
-                    bWriteProxyConfig = True
-                    sWarning = ""
-                Else
-                    iLastState = 0
-                    iNewState = 0
-                    sProxyStatus = "No proxy management."
-                    NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Warning, sWarning, "Proxy Management Disabled", 15000)
-                    NotifyIcon.Icon = mIcon(iLastState)
-                    NotifyIcon.Text = sProxyStatus
-                    bEnabled = False
-                    Try
-                        ' The settings form lives on its own thread and can close between the
-                        ' check and the assignment, so any failure is ignored.
-                        If frmSettings IsNot Nothing Then frmSettings.chkEnable.Checked = bEnabled
-                    Catch
-                    End Try
+
+            If sProxyServer <> "" Then
+                ' A server without a port gets the default port before it is compared and written, so
+                ' "proxy" becomes "proxy:80"; no server stays empty.
+                If sProxyServer.IndexOf(":") < 0 Then sProxyServer &= ":80"
+            End If
+
+            ReadProxyInfo(bDefaultState, sNewProxy, sNewOverride)
+            ' Manual edits are only checked when the state is steady and no write is already queued
+            ' for this tick.
+            If iNewState = iLastState And Not bWriteProxyConfig Then
+                'Als momenteel op automatisch staat, kijken of opslaan van profiel niet manueel gewijzigd is
+                Dim sWarning As String = ""
+                Select Case iLastState
+                    Case 1
+                        'Ingesteld op gebruik van proxyserver
+                        If Not bDefaultState Then
+                            'Proxy is manualy deactivated
+                            sWarning = "Proxy was deactivated manualy."
+                        Else
+                            If (sNewProxy <> sProxyServer) Or (sNewOverride <> sProxyOverride) Then
+                                If bChanged Then
+                                    NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, "Proxy changed -> " & sProxyServer, "Proxy Management", 15000)
+                                Else
+                                    sWarning = "Proxysettings were changed manualy."
+                                End If
+                            End If
+                        End If
+                    Case 2
+                        'Ingesteld op rechtstreekse internetverbinding zonder proxy (geen default proxy enable)
+                        If bDefaultState Then
+                            If Not bChanged Then
+                                'Proxy manueel geactiveerd
+                                sWarning = "Proxy was activated manualy."
+                            End If
+                        End If
+                End Select
+                If sWarning <> "" Then
+                    ' With forced updates, the queued write below restores the configured settings in
+                    ' this same tick. Without them, management is switched off and the state drops to
+                    ' 0.
+                    If bForceUpdates Then
+                        NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, sWarning, "Changed proxy settings restored!", 15000)
+                        NotifyIcon.Icon = mIcon(iLastState)
+                        NotifyIcon.Text = sProxyStatus
+                        bWriteProxyConfig = True
+                        sWarning = ""
+                    Else
+                        iLastState = 0
+                        iNewState = 0
+                        sProxyStatus = "No proxy management."
+                        NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Warning, sWarning, "Proxy Management Disabled", 15000)
+                        NotifyIcon.Icon = mIcon(iLastState)
+                        NotifyIcon.Text = sProxyStatus
+                        bEnabled = False
+                        Try
+                            ' The settings form lives on its own thread and can close between the
+                            ' check and the assignment, so any failure is ignored.
+                            If frmSettings IsNot Nothing Then frmSettings.chkEnable.Checked = bEnabled
+                        Catch
+                        End Try
+                    End If
                 End If
             End If
-        End If
 
-        If bWriteProxyConfig Then
-            SaveProxyInfo(bProxyEnable, sProxyServer, sProxyOverride)
-            bWriteProxyConfig = False
-        End If
-        ' Status, icon and registry are only touched when the state or the configured values
-        ' differ from the last tick.
-        If iNewState <> iLastState Or sProxyServer <> sLastProxy Or sProxyOverride <> sLastOverride Then
-            Select Case iNewState
-                Case 0
-                    sProxyStatus = "Proxy management disabled." & vbCrLf & _
-                        IIf(bDefaultState, "Proxy -> " & sNewProxy, "No proxy server")
-                Case 1
-                    sProxyStatus = "Proxy -> " & sProxyServer
-                    ' The balloon is shown only when leaving a managed state and the registry had
-                    ' the proxy off, so nothing is announced when the proxy was already active.
-                    If iLastState <> 0 And Not bDefaultState Then NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, "Proxy activated -> " & sProxyServer, "Proxy Management", 15000)
-                    SaveProxyInfo(True, sProxyServer, sProxyOverride)
-                Case 2
-                    sProxyStatus = "No proxy server"
-                    If iLastState <> 0 And bDefaultState Then NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, "Proxy deactivated", "Proxy Management", 15000)
-                    SaveProxyInfo(False, sProxyServer, sProxyOverride)
-                Case 3
-                    sProxyStatus = "Pending status: Proxy -> " & sProxyServer
-                    ' No registry write in the pending states; the change is applied once IE is
-                    ' gone.
-                    NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Warning, "Close Internet Explorer to activate the new proxy settings.", "Proxy Management", 15000)
-                Case 4
-                    sProxyStatus = "Pending status: No proxy server"
-                    NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Warning, "Close Internet Explorer to deactivate the proxy settings.", "Proxy Management", 15000)
-                Case 5
-                    sProxyStatus = "No network connection." & vbCrLf & _
-                        IIf(bDefaultState, "Proxy -> " & sNewProxy, "No proxy server")
-            End Select
-            iLastState = iNewState
-            sLastProxy = sProxyServer
-            sLastOverride = sProxyOverride
-            NotifyIcon.Icon = mIcon(iLastState)
-            NotifyIcon.Text = sProxyStatus
-        End If
-        tmrProxyManagement.Start()
+            If bWriteProxyConfig Then
+                SaveProxyInfo(bProxyEnable, sProxyServer, sProxyOverride)
+                bWriteProxyConfig = False
+            End If
+            ' Status, icon and registry are only touched when the state or the configured values
+            ' differ from the last tick.
+            If iNewState <> iLastState Or sProxyServer <> sLastProxy Or sProxyOverride <> sLastOverride Then
+                Select Case iNewState
+                    Case 0
+                        sProxyStatus = "Proxy management disabled." & vbCrLf & _
+                            IIf(bDefaultState, "Proxy -> " & sNewProxy, "No proxy server")
+                    Case 1
+                        sProxyStatus = "Proxy -> " & sProxyServer
+                        ' The balloon is shown only when leaving a managed state and the registry had
+                        ' the proxy off, so nothing is announced when the proxy was already active.
+                        If iLastState <> 0 And Not bDefaultState Then NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, "Proxy activated -> " & sProxyServer, "Proxy Management", 15000)
+                        SaveProxyInfo(True, sProxyServer, sProxyOverride)
+                    Case 2
+                        sProxyStatus = "No proxy server"
+                        If iLastState <> 0 And bDefaultState Then NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Info, "Proxy deactivated", "Proxy Management", 15000)
+                        SaveProxyInfo(False, sProxyServer, sProxyOverride)
+                    Case 3
+                        sProxyStatus = "Pending status: Proxy -> " & sProxyServer
+                        ' No registry write in the pending states; the change is applied once IE is
+                        ' gone.
+                        NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Warning, "Close Internet Explorer to activate the new proxy settings.", "Proxy Management", 15000)
+                    Case 4
+                        sProxyStatus = "Pending status: No proxy server"
+                        NotifyIcon.ShowBalloon(ShellComponents.NotifyIcon.EBalloonIcon.Warning, "Close Internet Explorer to deactivate the proxy settings.", "Proxy Management", 15000)
+                    Case 5
+                        sProxyStatus = "No network connection." & vbCrLf & _
+                            IIf(bDefaultState, "Proxy -> " & sNewProxy, "No proxy server")
+                End Select
+                iLastState = iNewState
+                sLastProxy = sProxyServer
+                sLastOverride = sProxyOverride
+                NotifyIcon.Icon = mIcon(iLastState)
+                NotifyIcon.Text = sProxyStatus
+            End If
+        Finally
+            tmrProxyManagement.Start()
+        End Try
     End Sub
 #End Region
 

@@ -49,6 +49,11 @@ Public Class ProxySwitchingTests
         bWriteProxyConfig = True
         Tick()
         Assert.Equal("True default.example:3128 *.local", Proxy())
+
+        ' A tick that fails, here with no network list, leaves the timer running.
+        nliNetworks = Nothing
+        Assert.ThrowsAny(Of Exception)(AddressOf Tick)
+        Assert.True(CType(GetType(mdlPCONFIG).GetField("_tmrProxyManagement", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Timers.Timer).Enabled)
     End Sub
 
     <Fact>

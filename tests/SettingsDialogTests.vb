@@ -56,10 +56,36 @@ Public Class SettingsDialogTests
                         frm.cmdMoveDown.PerformClick()
                         frm.lbProxyEnabledSubnets.SelectedIndex = 2
                         frm.cmdRemoveSubnet.PerformClick()
+                        ' The default settings lock the list: remove and move do nothing.
+                        frm.lbProxyEnabledSubnets.SelectedIndex = 0
+                        frm.radDefaultNetwork.Checked = True
+                        frm.cmdRemoveSubnet.PerformClick()
+                        frm.cmdMoveDown.PerformClick()
+                        frm.radNetworks.Checked = True
                         frm.cmdApply.PerformClick()
                     End Sub)
         CloseSettings(frm.cmdCancel)
         Assert.Equal("10.3.0.0 (255.255.0.0)=1, 10.1.0.0 (255.255.0.0)=2", Listed())
+    End Sub
+
+    <Fact>
+    Sub BrowseCancelledKeepsTheScript()
+        Dim frm As frmProxyConfiguration = OpenSettings()
+        OnForm(frm, Sub()
+                        frm.lbProxyEnabledSubnets.SelectedIndex = 0
+                        frm.txtScript.Text = """/bin/echo"" hello"
+                    End Sub)
+        Dim thrBrowse As New Threading.Thread(Sub() OnForm(frm, AddressOf frm.cmdBrowseScript.PerformClick))
+        thrBrowse.Start()
+        Dim frmBrowse As Form = Nothing
+        WaitFor(Function()
+                    frmBrowse = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Text = frm.ofdScript.Title)
+                    Return frmBrowse IsNot Nothing
+                End Function)
+        OnForm(frmBrowse, Sub() frmBrowse.DialogResult = DialogResult.Cancel)
+        Assert.True(thrBrowse.Join(10000))
+        Assert.Equal("""/bin/echo"" hello", frm.txtScript.Text)
+        CloseSettings(frm.cmdCancel)
     End Sub
 
     <Fact>
