@@ -38,7 +38,7 @@ Partial Module mdlPCONFIG
         sGuiPath = """" & sAssDir & IO.Path.DirectorySeparatorChar & PCONFIGGUIexe & """"
         bWriteProxyConfig = False
         Threading.Thread.CurrentThread.Name = "Proxy Auto Config"
-        Initializenotifyicon()
+        InitializeNotifyIcon()
         LoadConfig()
         tmrProxyManagement.Start()
         ' Application.Run has no main form and returns only after Application.Exit. The timer is
@@ -48,7 +48,7 @@ Partial Module mdlPCONFIG
         NotifyIcon.Dispose()
     End Sub
 
-    Private Sub Initializenotifyicon()
+    Private Sub InitializeNotifyIcon()
         ' Resources proxy1.ico to proxy6.ico fill mIcon(0) to mIcon(5), one icon per state.
         For i As Integer = 1 To 6 'Load icons from resources
             mIcon(i - 1) = New Icon(GetType(mdlPCONFIG).Assembly.GetManifestResourceStream("PCONFIG.proxy" & i & ".ico"))
@@ -110,7 +110,7 @@ Partial Module mdlPCONFIG
         ' Elapsed event and a failed one does not end proxy management.
         tmrProxyManagement.Stop()
         Try
-            sIP = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName.ToString).AddressList(0).ToString
+            sIP = System.Net.Dns.GetHostByName(System.Net.Dns.GetHostName).AddressList(0).ToString
             Dim iCurrentNetwork As Integer = IPLong(sIP)
 
             bChanged = False
@@ -140,8 +140,7 @@ Partial Module mdlPCONFIG
                         Next
 
                         'IE_is_running checken
-                        Dim iIERunning As Integer = IERunning()
-                        If iIERunning > 0 Then
+                        If IERunning() > 0 Then
                             bStatus = True
                         Else
                             bStatus = False
@@ -351,10 +350,7 @@ Partial Module mdlPCONFIG
 
 
     Function IERunning() As Integer
-        Dim arprocess As Process()
-
-        arprocess = Process.GetProcessesByName("iexplore")
-        IERunning = arprocess.Length
+        IERunning = Process.GetProcessesByName("iexplore").Length
     End Function
 
     Sub hdlSettings(ByVal sender As Object, ByVal e As EventArgs)
@@ -565,7 +561,6 @@ Partial Module mdlPCONFIG
                 Dim sValue As String
                 Dim bResult As Boolean = False
                 Dim rkHKCU_SW_MS_CV_Run As RegistryKey
-                Dim bGuiStartupChanged As Boolean
 
                 sValue = ""
                 Try
@@ -578,12 +573,10 @@ Partial Module mdlPCONFIG
                     If sValue <> "" And sValue <> sGuiPath Then
                         'Run path is not current installation path for PCONFIG.exe
                         'Return true, but set to false on next call to set path.
-                        bGuiStartupChanged = True
                         bResult = True
                     End If
                 Catch
-                    bGuiStartupChanged = False
-                    Return bGuiStartupChanged
+                    Return False
                 End Try
                 Return bResult
             End Get
