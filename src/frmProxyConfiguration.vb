@@ -1,8 +1,5 @@
 Option Explicit On 
 
-Imports System.Reflection
-Imports System.Runtime.InteropServices
-
 Public Class frmProxyConfiguration
 
     Public Sub New()
@@ -122,8 +119,7 @@ Public Class frmProxyConfiguration
                 End If
 
                 cmdRemoveSubnet.Enabled = True
-                Dim pProxyEnabledNetwork As NetworkListItem = CType(lbProxyEnabledSubnets.Items(lbProxyEnabledSubnets.SelectedIndex), NetworkListItem)
-                With pProxyEnabledNetwork
+                With CType(lbProxyEnabledSubnets.Items(lbProxyEnabledSubnets.SelectedIndex), NetworkListItem)
                     cmdBrowseScript.Enabled = True
                     txtScript.Enabled = True
                     chkProxyEnabled.Enabled = True
@@ -134,7 +130,6 @@ Public Class frmProxyConfiguration
                     txtProxyOverride.Text = .ProxyOverride
                     txtScript.Text = .Script
                 End With
-                pProxyEnabledNetwork = Nothing
             Else
                 cmdMoveUp.Image = imgMoveUpDis
                 cmdMoveDown.Image = imgMoveDownDis
@@ -159,8 +154,7 @@ Public Class frmProxyConfiguration
             cmdRemoveSubnet.Enabled = False
             lbProxyEnabledSubnets.Enabled = False
             ' Default mode edits nliDefNetwork directly; the subnet list is locked.
-            Dim pNetworkListItem As NetworkListItem = nliDefNetwork
-            With pNetworkListItem
+            With nliDefNetwork
                 chkProxyEnabled.Enabled = True
                 txtProxyServer.Enabled = True
                 txtProxyOverride.Enabled = True
@@ -171,7 +165,6 @@ Public Class frmProxyConfiguration
                 txtProxyOverride.Text = .ProxyOverride
                 txtScript.Text = .Script
             End With
-            pNetworkListItem = Nothing
         End If
     End Sub
 
@@ -270,27 +263,23 @@ Public Class frmProxyConfiguration
             ' Save settings for the selected network
             If lbProxyEnabledSubnets.SelectedIndex >= 0 Then
                 cmdRemoveSubnet.Enabled = True
-                ' Declared as Object, so the member access below is late-bound and resolves at run
+                ' Items holds Objects, so the member access below is late-bound and resolves at run
                 ' time.
-                Dim pNetworkListItem As Object = lbProxyEnabledSubnets.Items(lbProxyEnabledSubnets.SelectedIndex)
-                With pNetworkListItem
+                With lbProxyEnabledSubnets.Items(lbProxyEnabledSubnets.SelectedIndex)
                     .ProxyEnabled = chkProxyEnabled.Checked
                     .ProxyServer = txtProxyServer.Text
                     .ProxyOverride = txtProxyOverride.Text
                     .Script = txtScript.Text
                 End With
-                pNetworkListItem = Nothing
             End If
         Else
             ' Save settings for the default network
-            Dim pNetworkListItem As NetworkListItem = nliDefNetwork
-            With pNetworkListItem
+            With nliDefNetwork
                 .ProxyEnabled = chkProxyEnabled.Checked
                 .ProxyServer = txtProxyServer.Text
                 .ProxyOverride = txtProxyOverride.Text
                 .Script = txtScript.Text
             End With
-            pNetworkListItem = Nothing
         End If
         If chkEnable.Checked Then
             ' This is only ever raised here, never cleared, so unchecking the box leaves an
@@ -321,7 +310,6 @@ Public Class frmProxyConfiguration
             iTempLoadOrder = nli1.LoadOrder
 
             Dim nli2 As NetworkListItem = CType(lbProxyEnabledSubnets.Items(iIndex - 1), NetworkListItem)
-            iTempLoadOrder = nli1.LoadOrder
             ' Swap LoadOrder values as well as list positions so the stored order keeps matching
             ' the on-screen order.
             nli1.LoadOrder = nli2.LoadOrder
@@ -348,7 +336,6 @@ Public Class frmProxyConfiguration
             iTempLoadOrder = nli1.LoadOrder
 
             Dim nli2 As NetworkListItem = CType(lbProxyEnabledSubnets.Items(iIndex + 1), NetworkListItem)
-            iTempLoadOrder = nli1.LoadOrder
             nli1.LoadOrder = nli2.LoadOrder
             nli2.LoadOrder = iTempLoadOrder
 
