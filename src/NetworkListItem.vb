@@ -9,7 +9,7 @@ Public Class NetworkListItem
     ''' set.
     ''' </summary>
     Private iNetwork As Integer = 0
-    Private iSubnet As Integer = 0
+    Private iNetworkMask As Integer = 0
 
     Private iLoadOrder As Integer
     Private bProxyEnabled As Boolean
@@ -18,7 +18,7 @@ Public Class NetworkListItem
     Private sScript As String
 
     Public Overrides Function ToString() As String
-        Return IPStr(iNetwork) & " (" & IPStr(iSubnet) & ")"
+        Return IPStr(iNetwork) & " (" & IPStr(iNetworkMask) & ")"
     End Function
 
     Public Property LoadOrder() As Integer
@@ -89,17 +89,17 @@ Public Class NetworkListItem
 
     Public Property NetworkMask(Optional ByVal bBinary As Boolean = False) As Object
         Get
-            If bBinary Then Return iSubnet
-            Return IPStr(iSubnet)
+            If bBinary Then Return iNetworkMask
+            Return IPStr(iNetworkMask)
         End Get
         Set(ByVal Value As Object)
             ' Same rules as NetworkAddress.
             If Value Is Nothing Then
-                iSubnet = 0
+                iNetworkMask = 0
             ElseIf Value.GetType Is GetType(Integer) Then
-                iSubnet = Value
+                iNetworkMask = Value
             Else
-                iSubnet = IPLong(Value)
+                iNetworkMask = IPLong(Value)
             End If
         End Set
     End Property
